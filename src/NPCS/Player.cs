@@ -1,5 +1,4 @@
 using Mario.Particles;
-using Mario.States;
 using Mario.Tiles;
 using SFML.Graphics;
 using SFML.System;
