@@ -58,6 +58,10 @@ Partial Public Class MarioForm
 
     End Sub
 
+    Private Sub MenuItem2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MenuItem2.Click
+        Me.Close()
+    End Sub
+
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         If coinPictureBox.Top <= 0 Or coinPictureBox.Top >= ClientSize.Height - coinPictureBox.Height Then
             ' x is added to Top, so it is the vertical step; it flips when the coin touches the
