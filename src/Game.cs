@@ -19,7 +19,7 @@ namespace Mario
         public char[,] ReadLevel(int idLevel)
         {
             arrText = new List<string>();
-            System.IO.StreamReader streamReader = new System.IO.StreamReader(@"..\Levels\level" + (idLevel + 1) + ".txt");
+            System.IO.StreamReader streamReader = new System.IO.StreamReader(@"../Levels/level" + (idLevel + 1) + ".txt");
             string text = "";
             while (text != null)
             {
@@ -64,7 +64,7 @@ namespace Mario
         {
             for (int i = 0; i < countLevels; i++)
             {
-                reader[i] = new System.IO.StreamReader(@"..\Levels\level" + (i + 1) + ".txt");
+                reader[i] = new System.IO.StreamReader(@"../Levels/level" + (i + 1) + ".txt");
             }
         }
         public Game()

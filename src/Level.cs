@@ -110,7 +110,7 @@ namespace Mario
         }
         public void CreateFont()
         {
-            Font font = new Font(@"..\Fonts\Font_Standart.ttf");
+            Font font = new Font(@"../Fonts/Font_Standart.ttf");
             countExp = new Text("0", font);
             countExp.Color = new Color(84, 149, 255);
         }
