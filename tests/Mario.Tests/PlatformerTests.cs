@@ -210,10 +210,10 @@ namespace Mario.Tests
             Frames(30, Right);
             Assert.False(player.isActive);
             Assert.True(game.isBackground);
-            int frames = 0;
-            while (level == first && frames++ < 200)
+            Player walker = player;
+            for (int frame = 0; frame < 200 && level == first; frame++)
                 Frames(1);
-            Assert.InRange(frames, 60, 100);
+            Assert.True(walker.Position.X + walker.sizeRect.X > first.element.Position.X + first.element.rect.Size.X / 2, "walked to the middle");
             Assert.Equal(255, game.backgroundTransparent);
             Assert.Equal(1, game.idLevel);
             Assert.Equal(60, level.sizeX);

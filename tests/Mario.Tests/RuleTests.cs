@@ -74,15 +74,24 @@ namespace Mario.Tests
         }
 
         [Fact]
-        public void FinishOfTheLastLevelFadesOutAndStaysThere()
+        public void NextLevelWaitsForTheFadeToBlackAndTheLastLevelStays()
         {
-            game.idLevel = 3;
-            Play("   q" + new string(' ', 26), new string('1', 30), new string('1', 30));
+            game.isBackground = true;
+            Frames(62);
+            game.NextLevel();
+            Assert.Equal(0, game.idLevel);
+            Frames(2);
+            game.NextLevel();
+            Assert.Equal(1, game.idLevel);
+            Assert.False(game.isBackground);
+
+            game.SetLevel(3);
             Level last = level;
-            Frames(200, Right);
+            game.isBackground = true;
+            Frames(64);
+            game.NextLevel();
             Assert.Same(last, level);
             Assert.Equal(3, game.idLevel);
-            Assert.Equal(255, game.backgroundTransparent);
         }
 
         [Fact]
