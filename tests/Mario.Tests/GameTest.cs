@@ -75,13 +75,16 @@ namespace Mario.Tests
 
         internal Tiles.Tile Tile(int x, int y) => level.tile[x, y];
 
+        /// <summary>The CSFML window behind Program.win, for reading back what it shows.</summary>
+        internal static IntPtr WindowHandle =>
+            (IntPtr)typeof(RenderWindow).GetField("handle", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Program.win);
+
         /// <summary>Draws one more frame and reads a pixel of it back from the window.</summary>
         internal Color PixelAfterFrame(uint x, uint y)
         {
             Program.win.Clear(Program.backgroundColor);
             Program.win.Draw(game);
-            IntPtr window = (IntPtr)typeof(RenderWindow).GetField("handle", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Program.win);
-            IntPtr image = sfRenderWindow_capture(window);
+            IntPtr image = sfRenderWindow_capture(WindowHandle);
             Color pixel = sfImage_getPixel(image, x, y);
             sfImage_destroy(image);
             return pixel;

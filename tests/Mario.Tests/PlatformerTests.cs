@@ -14,8 +14,6 @@ namespace Mario.Tests
     /// <summary>One test for each of the platformer's jobs.</summary>
     public class PlatformerTests : GameTest
     {
-        IntPtr WindowHandle => (IntPtr)typeof(RenderWindow).GetField("handle", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(Program.win);
-
         static bool Same(Color a, Color b) => a.R == b.R && a.G == b.G && a.B == b.B;
 
         [Fact]
