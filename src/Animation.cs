@@ -51,7 +51,7 @@ namespace Mario
         {
             if (timer == 0)
             {
-                frame = new SFML.Graphics.IntRect(new SFML.System.Vector2i(frame.Left, frame.Top) + offset, new SFML.System.Vector2i(frame.Width, frame.Height));
+                frame = new SFML.Graphics.IntRect(new SFML.System.Vector2i(frame.Left, frame.Top) - offset, new SFML.System.Vector2i(frame.Width, frame.Height));
                 if (frame.Top + frame.Height > size.Y)
                     frame = new SFML.Graphics.IntRect(new SFML.System.Vector2i(frame.Left, size.Y - frame.Height), new SFML.System.Vector2i(frame.Width, frame.Height));
                 if (frame.Top < 0)

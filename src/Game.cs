@@ -27,6 +27,7 @@ namespace Mario
                 if (text != null)
                     arrText.Add(text);
             }
+            streamReader.Close();
             char[,] newMap = new char[arrText[0].Length, arrText.Count];
             for (int y = 0; y < arrText.Count; y++)
             {
@@ -41,11 +42,14 @@ namespace Mario
         {
             idLevel = id;
             level = new Level(ReadLevel(id), this);
+            isBackground = false;
         }
         public void NextLevel()
         {
             if (backgroundTransparent >= 255)
             {
+                if (idLevel + 1 >= countLevels)
+                    idLevel = -1;
                 if (idLevel + 1 < countLevels)
                 {
                     idLevel++;

@@ -53,7 +53,7 @@ namespace Mario.BackgroundElements
         {
             if (!isIntersect)
             {
-                FloatRect PlayerRect = new FloatRect(level.player.Position, level.player.sizeRect);
+                FloatRect PlayerRect = new FloatRect(level.player.Position - level.player.rect.Origin, level.player.sizeRect);
                 FloatRect TileRect = new FloatRect(Position, rect.Size);
                 if (PlayerRect.Intersects(TileRect))
                 {

@@ -11,6 +11,7 @@ namespace Mario.NPCS
         public bool moveRight;
         public float speedMove;
         private int timer;
+        private int timerSmoke;
         private int time;
 
         public Fire(Vector2f position, Level level, float speedMove, bool moveRight) : base(position, new Vector2f(Tile.SIZE, Tile.SIZE * 2), Content.NPC_Fire, Color.White, 7, 1, 15, true, NPCType.FIRE, level)
@@ -29,13 +30,14 @@ namespace Mario.NPCS
                 timer = 0;
             if (timer == 0)
             {
-                for (int i = 0; i < Level.rand.Next(count / 2, count); i++)
+                count = Level.rand.Next(count / 2, count);
+                for (int i = 0; i < count; i++)
                 {
                     float x = Level.rand.Next((int)Position.X, (int)(Position.X + sizeRect.X));
                     float y = Level.rand.Next((int)Position.Y, (int)(Position.Y + sizeRect.Y));
 
                     Particle particle = new Particle_Fire(new Vector2f(x, y), level);
-                    particle.velocity = new Vector2f(Level.rand.Next(-1, 1), 0);
+                    particle.velocity = new Vector2f(Level.rand.Next(-1, 2), 0);
                 }
                 timer = Level.rand.Next(time / 2, time);
             }
@@ -43,20 +45,21 @@ namespace Mario.NPCS
 
         public void CreatedParticleSmoke(int count)
         {
-            timer--;
-            if (timer < 0)
-                timer = 0;
-            if (timer == 0)
+            timerSmoke--;
+            if (timerSmoke < 0)
+                timerSmoke = 0;
+            if (timerSmoke == 0)
             {
-                for (int i = 0; i < Level.rand.Next(count / 2, count); i++)
+                count = Level.rand.Next(count / 2, count);
+                for (int i = 0; i < count; i++)
                 {
                     float x = Level.rand.Next((int)Position.X, (int)(Position.X + sizeRect.X));
                     float y = Level.rand.Next((int)Position.Y, (int)(Position.Y + sizeRect.Y));
 
                     Particle particle = new Particle_Smoke(new Vector2f(x, y), level);
-                    particle.velocity = new Vector2f(Level.rand.Next(-1, 1), 0);
+                    particle.velocity = new Vector2f(Level.rand.Next(-1, 2), 0);
                 }
-                timer = Level.rand.Next(time / 2, time);
+                timerSmoke = Level.rand.Next(time / 2, time);
             }
         }
 
@@ -68,7 +71,7 @@ namespace Mario.NPCS
                 float y = Level.rand.Next((int)Position.Y, (int)(Position.Y + sizeRect.Y));
 
                 Particle particle = new Particle_Fire(new Vector2f(x, y), level);
-                particle.velocity = new Vector2f(Level.rand.Next(-2, 2), particle.velocity.Y);
+                particle.velocity = new Vector2f(Level.rand.Next(-2, 3), particle.velocity.Y);
             }
         }
 

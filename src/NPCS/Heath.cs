@@ -32,7 +32,7 @@ namespace Mario.NPCS
         public void FindPlayer()
         {
             FloatRect rectA = new FloatRect(Position, sizeRect);
-            FloatRect rectB = new FloatRect(level.player.Position, level.player.sizeRect);
+            FloatRect rectB = new FloatRect(level.player.Position - level.player.rect.Origin, level.player.sizeRect);
             if (rectA.Intersects(rectB))
             {
                 GetHeath();

@@ -35,7 +35,7 @@ namespace Mario.NPCS
 
         public void FindPlayer()
         {
-            FloatRect rectA = new FloatRect(level.player.Position, level.player.sizeRect);
+            FloatRect rectA = new FloatRect(level.player.Position - level.player.rect.Origin, level.player.sizeRect);
             FloatRect rectB = new FloatRect(Position, sizeRect);
             if (rectA.Intersects(rectB))
             {

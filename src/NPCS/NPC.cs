@@ -29,6 +29,7 @@ namespace Mario.NPCS
         public Vector2f velocity;
 
         public RectangleShape rect;
+        public Color color;
 
         public NPCType type;
         public Level level;
@@ -48,6 +49,7 @@ namespace Mario.NPCS
             Position = position;
             rect.Texture = texture;
             rect.FillColor = color;
+            this.color = color;
 
             g = G;
             bool find = false;
@@ -73,6 +75,7 @@ namespace Mario.NPCS
             rect = new RectangleShape(sizeRect);
             Position = position;
             rect.FillColor = color;
+            this.color = color;
         }
 
         public virtual void CreateParticlesByDamage(int count)
@@ -103,7 +106,7 @@ namespace Mario.NPCS
                 {
                     Random random = new Random();
                     CreateParticlesByDamage(15);
-                    velocity += new Vector2f(random.Next(-2, 2), push);
+                    velocity += new Vector2f(random.Next(-2, 3), push);
                     heath -= damage;
                     if (!(heath > 0))
                     {
@@ -126,7 +129,7 @@ namespace Mario.NPCS
                 isDead = true;
                 Random random = new Random();
                 level.player.exp += price;
-                velocity = new Vector2f(random.Next(-2, 2), -10);
+                velocity = new Vector2f(random.Next(-2, 3), -10);
             }
         }
 
@@ -154,7 +157,7 @@ namespace Mario.NPCS
                                     float sY = rectB.Top - (rectA.Top + rectA.Height);
                                     Position += new Vector2f(0, sY);
                                 }
-                                if (rectA.Top < rectB.Top + rectB.Height && rectA.Top + rectA.Width > rectB.Top + rectB.Height && rectA.Left + rectA.Width / 2 >= rectB.Left && rectA.Left + rectA.Width / 2 <= rectB.Left + rectB.Width)
+                                if (rectA.Top < rectB.Top + rectB.Height && rectA.Top + rectA.Height > rectB.Top + rectB.Height && rectA.Left + rectA.Width / 2 >= rectB.Left && rectA.Left + rectA.Width / 2 <= rectB.Left + rectB.Width)
                                 {
                                     velocity = new Vector2f(0, 1);
                                     float sY = rectB.Top + rectB.Height - rectA.Top;
@@ -242,7 +245,7 @@ namespace Mario.NPCS
             if (timerImortal > 0)
                 rect.FillColor = new Color(255, 100, 100);
             else
-                rect.FillColor = new Color(255, 255, 255);
+                rect.FillColor = color;
             target.Draw(rect, states);
         }
     }

@@ -8,7 +8,7 @@ namespace Mario.NPCS
         {
             NPC npc = null;
             if (type == NPCType.GUMBA)
-                npc = new Gumba(pos, level, Level.rand.Next(1, 2), true);
+                npc = new Gumba(pos, level, Level.rand.Next(1, 3), true);
             if (type == NPCType.VENUS)
                 npc = new Venus(pos, level);
             if (type == NPCType.MONEY)
@@ -16,9 +16,9 @@ namespace Mario.NPCS
             if (type == NPCType.PLAYER)
                 npc = new Player(pos, level, 5, -10);
             if (type == NPCType.HAMSTER)
-                npc = new Hamster(pos, level, Level.rand.Next(1, 2), true);
+                npc = new Hamster(pos, level, Level.rand.Next(1, 3), true);
             if (type == NPCType.FIRE)
-                npc = new Fire(pos, level, Level.rand.Next(1, 2), true);
+                npc = new Fire(pos, level, Level.rand.Next(1, 3), true);
             if (type == NPCType.HEATH)
                 npc = new Heath(pos, level);
             if (type == NPCType.SLIME)

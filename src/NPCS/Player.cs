@@ -33,8 +33,8 @@ namespace Mario.NPCS
                     if (level.npc[i] != this)
                         if (level.npc[i].isEnemy && !level.npc[i].isDead)
                         {
-                            FloatRect rectA = new FloatRect(Position, sizeRect);
-                            FloatRect rectB = new FloatRect(level.npc[i].Position, level.npc[i].sizeRect);
+                            FloatRect rectA = new FloatRect(Position - rect.Origin, sizeRect);
+                            FloatRect rectB = new FloatRect(level.npc[i].Position - level.npc[i].rect.Origin, level.npc[i].sizeRect);
                             if (rectA.Intersects(rectB) && velocity.Y > 0 )
                             {
                                 if(level.npc[i]!=null)

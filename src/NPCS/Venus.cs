@@ -26,13 +26,14 @@ namespace Mario.NPCS
                 timer = 0;
             if (timer == 0)
             {
-                for (int i = 0; i < Level.rand.Next(count / 2, count); i++)
+                count = Level.rand.Next(count / 2, count);
+                for (int i = 0; i < count; i++)
                 {
                     float x = Level.rand.Next((int)Position.X, (int)(Position.X+sizeRect.X));
                     float y = Level.rand.Next((int)Position.Y, (int)(Position.Y + sizeRect.Y));
 
                     Particle particle = new Particle_Follower(new Vector2f(x, y), level);
-                    particle.velocity = new Vector2f(Level.rand.Next(-1, 1), 0);
+                    particle.velocity = new Vector2f(Level.rand.Next(-1, 2), 0);
                 }
                 timer = Level.rand.Next((int)time/2, (int)time);
             }
@@ -46,7 +47,7 @@ namespace Mario.NPCS
                 float y = Level.rand.Next((int)Position.Y, (int)(Position.Y + sizeRect.Y));
 
                 Particle particle = new Particle_Follower(new Vector2f(x, y), level);
-                    particle.velocity = new Vector2f(Level.rand.Next(-2, 2), 0);
+                    particle.velocity = new Vector2f(Level.rand.Next(-2, 3), 0);
             }
         }
 

@@ -31,7 +31,7 @@ namespace Mario.Particles
             this.g = g;
             this.time = Level.rand.Next(time/2,time);
 
-            timerLive = time;
+            timerLive = this.time;
 
             Position = position;
             rect.Texture = texture;

@@ -10,7 +10,7 @@ namespace Mario.Particles
         private float maxOffset = 10;
         public Particle_Heath(Vector2f position, Level level) : base(position, new Vector2f(10,10), -0.2f, 30, Content.NPC_Heath, level)
         {
-            velocity = new Vector2f(Level.rand.Next(-2, 2), 0);
+            velocity = new Vector2f(Level.rand.Next(-2, 3), 0);
             g = -Level.rand.Next(2, 6);
             g /= 10;
         }

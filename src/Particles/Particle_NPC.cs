@@ -12,7 +12,7 @@ namespace Mario.Particles
         {
             particleMove = new Animation(Content.Particle_Money, new Vector2i(0, 0), new Vector2i(79, 16), new Vector2i(15, 16), new Vector2i(16, 0), 10);
             rect.TextureRect = new IntRect(Level.rand.Next(0, (int)Content.Particle_Money.Size.X), Level.rand.Next(0, (int)Content.Particle_Money.Size.X), (int)sizeRect.X, (int)sizeRect.Y);
-            velocity = new Vector2f(Level.rand.Next(-4, 4), 0);
+            velocity = new Vector2f(Level.rand.Next(-4, 5), 0);
             rect.FillColor = Color.Red;
         }
 

@@ -47,12 +47,13 @@ namespace Mario.Tiles
                 timer = 0;
             if(timer == 0)
             {
-                for (int i = 0; i < Level.rand.Next(count/2,count); i++)
+                count = Level.rand.Next(count/2,count);
+                for (int i = 0; i < count; i++)
                 {
                     float X = Level.rand.Next((int)Position.X, (int)(Position.X + SIZE));
                     float Y = Level.rand.Next((int)Position.Y, (int)(Position.Y + SIZE)); 
                     Particle newParticle = new Particle_Follower(new SFML.System.Vector2f(X,Y), level);
-                    newParticle.velocity = new SFML.System.Vector2f(Level.rand.Next(-1, 1), 0);
+                    newParticle.velocity = new SFML.System.Vector2f(Level.rand.Next(-1, 2), 0);
                 }
                 timer = Level.rand.Next(time / 2, time);
             }

@@ -19,6 +19,7 @@ namespace SFML.System
         public int Y;
         public Vector2i(int x, int y) { X = x; Y = y; }
         public static Vector2i operator +(Vector2i a, Vector2i b) => new Vector2i(a.X + b.X, a.Y + b.Y);
+        public static Vector2i operator -(Vector2i a, Vector2i b) => new Vector2i(a.X - b.X, a.Y - b.Y);
         public static Vector2i operator *(Vector2i a, int k) => new Vector2i(a.X * k, a.Y * k);
     }
 

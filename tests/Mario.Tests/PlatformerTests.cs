@@ -72,7 +72,7 @@ namespace Mario.Tests
             Frames(10);
             Money coin = level.npc.OfType<Money>().Single();
             Assert.Equal(0, player.exp);
-            Frames(2, Right);
+            Frames(5, Right);
             Assert.Equal(coin.price, player.exp);
             Assert.Null(level.npc[coin.id]);
             Assert.Contains(level.particle, particle => particle is Particles.Particle_Money);
@@ -237,7 +237,9 @@ namespace Mario.Tests
             game.SetLevel(2);
             Frames(5);
             Assert.Equal(50, level.sizeX);
+            game.isBackground = true;
             game.SetLevel(0);
+            Assert.False(game.isBackground);
             Assert.Equal(0, game.idLevel);
             Assert.Equal(36, level.sizeX);
             Assert.Equal(0, player.exp);

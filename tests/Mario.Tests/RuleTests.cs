@@ -54,6 +54,25 @@ namespace Mario.Tests
         }
 
         [Fact]
+        public void EnemiesHurtThePlayerWhereTheyTouchHisBodyFromEitherSide()
+        {
+            foreach (string row in new[] { "9         ", "     92   " })
+            {
+                Play(row, "1111111111", "1111111111");
+                player.Position = new Vector2f(50, 224);
+                for (int frame = 0; frame < 200 && player.heath == 5; frame++)
+                    Frames(1);
+                Gumba gumba = level.npc.OfType<Gumba>().Single();
+                float body = player.Position.X - player.rect.Origin.X;
+                Assert.Equal(4, player.heath);
+                if (gumba.Position.X < body)
+                    Assert.InRange(gumba.Position.X + gumba.sizeRect.X - body, 0, 4);
+                else
+                    Assert.InRange(body + player.sizeRect.X - gumba.Position.X, 0, 4);
+            }
+        }
+
+        [Fact]
         public void WalkersTurnAtWallsAndLedges()
         {
             Play("         9          2  9  2", "1111    11111       1111111", "1111    11111       1111111");
@@ -74,7 +93,7 @@ namespace Mario.Tests
         }
 
         [Fact]
-        public void NextLevelWaitsForTheFadeToBlackAndTheLastLevelStays()
+        public void NextLevelWaitsForTheFadeToBlackAndTheLastLevelLeadsBackToTheFirst()
         {
             game.isBackground = true;
             Frames(62);
@@ -86,16 +105,16 @@ namespace Mario.Tests
             Assert.False(game.isBackground);
 
             game.SetLevel(3);
-            Level last = level;
             game.isBackground = true;
             Frames(64);
             game.NextLevel();
-            Assert.Same(last, level);
-            Assert.Equal(3, game.idLevel);
+            Assert.Equal(0, game.idLevel);
+            Assert.Equal(36, level.sizeX);
+            Assert.False(game.isBackground);
         }
 
         [Fact]
-        public void AnimationStepsOnceItsTimeIsUpWrapsPastItsLastFrameAndClampsToTheTexture()
+        public void AnimationStepsOnceItsTimeIsUpWrapsPastItsLastFrameClampsToTheTextureAndStepsBack()
         {
             var spin = new Animation(Content.NPC_Money, new Vector2i(0, 0), new Vector2i(49, 11), new Vector2i(10, 11), new Vector2i(11, 0), 5);
             var lefts = Enumerable.Range(0, 25).Select(tick => { spin.Update(); spin.NextFrame(); return spin.frame.Left; }).ToArray();
@@ -103,6 +122,10 @@ namespace Mario.Tests
             Assert.Equal(new[] { 11, 22, 33, 0, 11 }, lefts.Where((left, tick) => tick % 5 == 0));
             spin.SetFrame(10);
             Assert.Equal(49 - 10, spin.frame.Left);
+            for (int tick = 0; tick < 5; tick++)
+                spin.Update();
+            spin.BackFrame();
+            Assert.Equal(49 - 10 - 11, spin.frame.Left);
         }
     }
 }

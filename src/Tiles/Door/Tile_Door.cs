@@ -12,12 +12,13 @@ namespace Mario.Tiles.Door
         }
         public void CreatedParticle(int count)
         {
-            for (int i = 0; i < Level.rand.Next(count / 2, count); i++)
+            count = Level.rand.Next(count / 2, count);
+            for (int i = 0; i < count; i++)
             {
                 float X = Level.rand.Next((int)Position.X, (int)(Position.X + SIZE));
                 float Y = Level.rand.Next((int)Position.Y, (int)(Position.Y + SIZE));
                 Particle newParticle = new Particle_Follower(new SFML.System.Vector2f(X, Y), level);
-                newParticle.velocity = new SFML.System.Vector2f(Level.rand.Next(-1, 1), Level.rand.Next(-1,1));
+                newParticle.velocity = new SFML.System.Vector2f(Level.rand.Next(-1, 2), Level.rand.Next(-1, 2));
             }
         }
         public void OpenDoor()
