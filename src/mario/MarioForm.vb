@@ -80,9 +80,10 @@ Partial Public Class MarioForm
         coinPictureBox.Left += y
 
         'coin collision
-        If marioPictureBox.Left = coinPictureBox.Left + coinPictureBox.Width And _
-            coinPictureBox.Top < marioPictureBox.Top And _
-            marioPictureBox.Top < coinPictureBox.Top + coinPictureBox.Height Then
+        If marioPictureBox.Left <= coinPictureBox.Left + coinPictureBox.Width And _
+            coinPictureBox.Left <= marioPictureBox.Left + marioPictureBox.Width And _
+            coinPictureBox.Top <= marioPictureBox.Top + marioPictureBox.Height And _
+            marioPictureBox.Top <= coinPictureBox.Top + coinPictureBox.Height Then
             coinrespawn()
         End If
         If marioPictureBox.Top = coinPictureBox.Top + coinPictureBox.Height And _
@@ -131,9 +132,9 @@ Partial Public Class MarioForm
         ' it respawns.
         coincountinteger += 1
         countLabel.Text = "Coins:" + coincountinteger.ToString
-        ' The new position is not clamped to the bounce limits used in Timer1_Tick.
-        coinPictureBox.Left = RandomNumberx()
-        coinPictureBox.Top = RandomNumbery()
+        ' The new position stays inside the bounce limits used in Timer1_Tick.
+        coinPictureBox.Left = RandomNumberx(ClientSize.Width - coinPictureBox.Width)
+        coinPictureBox.Top = RandomNumbery(ClientSize.Height - coinPictureBox.Height)
 
 
     End Sub
@@ -196,6 +197,7 @@ Partial Public Class MarioForm
         myGraphics.DrawLine(Black, 26, 48, 26, 52)
         myGraphics.DrawLine(Yellow, 26, 52, 26, 60)
         myGraphics.DrawLine(Black, 26, 60, 26, 64)
+        Black.Dispose() : Yellow.Dispose() : White.Dispose()
 
     End Sub
 
@@ -259,6 +261,7 @@ Partial Public Class MarioForm
         myGraphics.DrawLine(Black, 40, 56, 48, 56)
         myGraphics.DrawLine(Black, 12, 60, 28, 60)
         myGraphics.DrawLine(Black, 36, 60, 52, 60)
+        Black.Dispose() : Red.Dispose() : Brown.Dispose() : White.Dispose()
 
     End Sub
 

@@ -80,24 +80,25 @@ Public Class MarioFormTests
     End Sub
 
     ' Mario's corner at a share of the coin's size from the coin's corner, once the tick has moved
-    ' the coin to (101, 101): on each of its four edges, and inside it off every edge.
+    ' the coin to (11, 11) in a client area made small: on its right edge, over it with no edge
+    ' lined up, and clear of it. A caught coin comes back inside the limits it bounces at.
     <Theory>
     <InlineData(1.0, 0.5, True)>
-    <InlineData(0.5, 1.0, True)>
-    <InlineData(0.0, 0.5, True)>
-    <InlineData(0.5, 0.0, True)>
-    <InlineData(0.5, 0.5, False)>
-    Public Sub MarioEdgeOnToTheCoinCatchesIt(shareX As Double, shareY As Double, caught As Boolean)
+    <InlineData(-0.5, -0.5, True)>
+    <InlineData(1.5, 0.5, False)>
+    Public Sub MarioMeetingTheCoinCatchesIt(shareX As Double, shareY As Double, caught As Boolean)
+        form.ClientSize = New Size(100, 100)
         Dim coin = Box("coinPictureBox")
-        coin.Location = New Point(100, 100)
-        Box("marioPictureBox").Location = New Point(101 + CInt(shareX * coin.Width), 101 + CInt(shareY * coin.Height))
+        coin.Location = New Point(10, 10)
+        Box("marioPictureBox").Location = New Point(11 + CInt(shareX * coin.Width), 11 + CInt(shareY * coin.Height))
         Tick()
         If caught Then
             Assert.Equal("Coins:1", Box("countLabel").Text)
-            Assert.NotEqual(New Point(101, 101), coin.Location)
+            Assert.InRange(coin.Left, 0, form.ClientSize.Width - coin.Width)
+            Assert.InRange(coin.Top, 0, form.ClientSize.Height - coin.Height)
         Else
             Assert.Equal("", Box("countLabel").Text)
-            Assert.Equal(New Point(101, 101), coin.Location)
+            Assert.Equal(New Point(11, 11), coin.Location)
         End If
     End Sub
 
