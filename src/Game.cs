@@ -10,7 +10,7 @@ namespace Mario
         public RectangleShape background;
         public Level level;
         public float backgroundTransparent;
-        public bool isTrue = false;
+        public bool isRestartPressed = false;
         public bool isBackground = false;
         public static System.IO.StreamReader[] reader = new System.IO.StreamReader[5];
         public int countLevels;
@@ -85,15 +85,15 @@ namespace Mario
             states.Transform *= Transform;
             if (Keyboard.IsKeyPressed(Keyboard.Key.R))
             {
-                if (!isTrue)
+                if (!isRestartPressed)
                 {
                     SetLevel(0);
-                    isTrue = true;
+                    isRestartPressed = true;
                 }
             }
             else
             {
-                isTrue = false;
+                isRestartPressed = false;
             }
             background = new RectangleShape((Vector2f)Program.win.Size);
             if (isBackground)

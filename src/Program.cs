@@ -19,9 +19,8 @@ namespace Mario
         }
         public static float GetDistance(Vector2f vec1, Vector2f vec2)
         {
-            Vector2f Dir = vec2 - vec1;
-            float distance = (float)Math.Sqrt(Dir.X * Dir.X + Dir.Y * Dir.Y);
-            return distance;
+            Vector2f dir = vec2 - vec1;
+            return (float)Math.Sqrt(dir.X * dir.X + dir.Y * dir.Y);
         }
         static void Main(string[] args)
         {

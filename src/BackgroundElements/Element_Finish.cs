@@ -53,9 +53,9 @@ namespace Mario.BackgroundElements
         {
             if (!isIntersect)
             {
-                FloatRect PlayerRect = new FloatRect(level.player.Position - level.player.rect.Origin, level.player.sizeRect);
-                FloatRect TileRect = new FloatRect(Position, rect.Size);
-                if (PlayerRect.Intersects(TileRect))
+                FloatRect playerRect = new FloatRect(level.player.Position - level.player.rect.Origin, level.player.sizeRect);
+                FloatRect finishRect = new FloatRect(Position, rect.Size);
+                if (playerRect.Intersects(finishRect))
                 {
                     
                     level.player.isActive = false;

@@ -8,7 +8,7 @@ namespace Mario.Particles
     {
         public int timer;
         public int time = 100;
-        public float c;
+        public float sinCount;
         public Vector2f sinPos;
         public float offset = 10;
         public Particle_Follower(Vector2f position, Level level) : base(position, new Vector2f(10, 10), 0.5f, 100, Content.Particle_Follower, level)
@@ -27,10 +27,10 @@ namespace Mario.Particles
                 rect.Scale = new Vector2f(-rect.Scale.X,1);
                 timer = time;
             }
-            c += 0.1f;
-            if (c > 36)
-                c = 0;
-            sinPos = new Vector2f((float)Math.Sin(c)*offset,0);
+            sinCount += 0.1f;
+            if (sinCount > 36)
+                sinCount = 0;
+            sinPos = new Vector2f((float)Math.Sin(sinCount)*offset,0);
             rect.Position = sinPos;
             velocity = new Vector2f(velocity.X, g);
         }

@@ -7,7 +7,7 @@ namespace Mario.Particles
 {
     class Particle_Smoke : Particle
     {
-        private float c;
+        private float sinCount;
         private float offset = 10;
 
         public Particle_Smoke(Vector2f position, Level level) : base(position, new Vector2f(10, 10), -0.5f, 100, Content.Particle_Smoke, level)
@@ -17,11 +17,11 @@ namespace Mario.Particles
 
         public override void Update()
         {
-            c += 0.05f;
-            if (c > 36)
-                c = 0;
+            sinCount += 0.05f;
+            if (sinCount > 36)
+                sinCount = 0;
             velocity = new Vector2f(velocity.X, g);
-            rect.Position = new Vector2f((float)Math.Sin(c) * offset, 0);
+            rect.Position = new Vector2f((float)Math.Sin(sinCount) * offset, 0);
             rect.Rotation += 1;
         }
     }

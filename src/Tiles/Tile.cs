@@ -113,17 +113,17 @@ namespace Mario.Tiles
                 for (int i = 0; i < npc.Count; i++)
                 {
                     npc[i].Position = new Vector2f(x * SIZE, y * SIZE);
-                    bool isTrue = true;
+                    bool notSet = true;
                     for (int j = 0; j < level.npc.Count; j++)
                     {
                         if (level.npc[j] == null)
                         {
                             level.npc[j] = npc[i];
-                            isTrue = false;
+                            notSet = false;
                             break;
                         }
                     }
-                    if (isTrue)
+                    if (notSet)
                     {
                         level.npc.Add(npc[i]);
                     }

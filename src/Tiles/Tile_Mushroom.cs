@@ -10,35 +10,35 @@ namespace Mario.Tiles
         }
         public void SetTileRectMushroom()
         {
-            int playerPosX = (int)(Position.X / SIZE);
-            int palyerPosY = (int)(Position.Y / SIZE);
-            if (GetType(playerPosX - 1, palyerPosY) == TileType.MUSHROOM && GetType(playerPosX, palyerPosY - 1) != TileType.MUSHROOM
-                && GetType(playerPosX + 1, palyerPosY) == TileType.MUSHROOM && GetType(playerPosX, palyerPosY + 1) == TileType.MUSHROOM)
+            int tileX = (int)(Position.X / SIZE);
+            int tileY = (int)(Position.Y / SIZE);
+            if (GetType(tileX - 1, tileY) == TileType.MUSHROOM && GetType(tileX, tileY - 1) != TileType.MUSHROOM
+                && GetType(tileX + 1, tileY) == TileType.MUSHROOM && GetType(tileX, tileY + 1) == TileType.MUSHROOM)
             {
                 rect.TextureRect = new IntRect(16, 0, 16, 16);
             }
-            else if (GetType(playerPosX - 1, palyerPosY) != TileType.MUSHROOM && GetType(playerPosX, palyerPosY - 1) != TileType.MUSHROOM
-                && GetType(playerPosX + 1, palyerPosY) == TileType.MUSHROOM && GetType(playerPosX, palyerPosY + 1) != TileType.MUSHROOM)
+            else if (GetType(tileX - 1, tileY) != TileType.MUSHROOM && GetType(tileX, tileY - 1) != TileType.MUSHROOM
+                && GetType(tileX + 1, tileY) == TileType.MUSHROOM && GetType(tileX, tileY + 1) != TileType.MUSHROOM)
             {
                 rect.TextureRect = new IntRect(0, 0, 16, 16);
             }
-            else if (GetType(playerPosX - 1, palyerPosY) == TileType.MUSHROOM && GetType(playerPosX, palyerPosY - 1) != TileType.MUSHROOM
-                && GetType(playerPosX + 1, palyerPosY) != TileType.MUSHROOM && GetType(playerPosX, palyerPosY + 1) != TileType.MUSHROOM)
+            else if (GetType(tileX - 1, tileY) == TileType.MUSHROOM && GetType(tileX, tileY - 1) != TileType.MUSHROOM
+                && GetType(tileX + 1, tileY) != TileType.MUSHROOM && GetType(tileX, tileY + 1) != TileType.MUSHROOM)
             {
                 rect.TextureRect = new IntRect(32, 0, 16, 16);
             }
-            else if (GetType(playerPosX - 1, palyerPosY) != TileType.MUSHROOM && GetType(playerPosX, palyerPosY - 1) == TileType.MUSHROOM
-                && GetType(playerPosX + 1, palyerPosY) != TileType.MUSHROOM && GetType(playerPosX, palyerPosY + 1) == TileType.MUSHROOM)
+            else if (GetType(tileX - 1, tileY) != TileType.MUSHROOM && GetType(tileX, tileY - 1) == TileType.MUSHROOM
+                && GetType(tileX + 1, tileY) != TileType.MUSHROOM && GetType(tileX, tileY + 1) == TileType.MUSHROOM)
             {
                 rect.TextureRect = new IntRect(16, 16, 16, 16);
             }
-            else if (GetType(playerPosX - 1, palyerPosY) != TileType.MUSHROOM && GetType(playerPosX, palyerPosY - 1) == TileType.MUSHROOM
-                && GetType(playerPosX + 1, palyerPosY) != TileType.MUSHROOM && GetType(playerPosX, palyerPosY + 1) != TileType.MUSHROOM)
+            else if (GetType(tileX - 1, tileY) != TileType.MUSHROOM && GetType(tileX, tileY - 1) == TileType.MUSHROOM
+                && GetType(tileX + 1, tileY) != TileType.MUSHROOM && GetType(tileX, tileY + 1) != TileType.MUSHROOM)
             {
                 rect.TextureRect = new IntRect(0, 16, 16, 16);
             }
-            else if (GetType(playerPosX - 1, palyerPosY) == TileType.MUSHROOM && GetType(playerPosX, palyerPosY - 1) != TileType.MUSHROOM
-                && GetType(playerPosX + 1, palyerPosY) == TileType.MUSHROOM && GetType(playerPosX, palyerPosY + 1) != TileType.MUSHROOM)
+            else if (GetType(tileX - 1, tileY) == TileType.MUSHROOM && GetType(tileX, tileY - 1) != TileType.MUSHROOM
+                && GetType(tileX + 1, tileY) == TileType.MUSHROOM && GetType(tileX, tileY + 1) != TileType.MUSHROOM)
             {
                 rect.TextureRect = new IntRect(32, 16, 16, 16);
             }

@@ -16,48 +16,48 @@ namespace Mario.Tiles
         public void SetTileRectPlatform()
         {
 
-            int playerPosX = (int)(Position.X / SIZE);
-            int playerPosY = (int)(Position.Y / SIZE);
-            if (GetType(playerPosX - 1, playerPosY) == TileType.PLATFORM
-               && GetType(playerPosX + 1, playerPosY) == TileType.PLATFORM)
+            int tileX = (int)(Position.X / SIZE);
+            int tileY = (int)(Position.Y / SIZE);
+            if (GetType(tileX - 1, tileY) == TileType.PLATFORM
+               && GetType(tileX + 1, tileY) == TileType.PLATFORM)
             {
                 rect.TextureRect = new IntRect(0, 14, 14, 14);
             }
-            else if (GetType(playerPosX - 1, playerPosY) != TileType.PLATFORM
-                 && GetType(playerPosX + 1, playerPosY) == TileType.PLATFORM)
+            else if (GetType(tileX - 1, tileY) != TileType.PLATFORM
+                 && GetType(tileX + 1, tileY) == TileType.PLATFORM)
             {
                 rect.TextureRect = new IntRect(0, 0, 14, 14);
             }
-            else if (GetType(playerPosX - 1, playerPosY) == TileType.PLATFORM
-                 && GetType(playerPosX + 1, playerPosY) != TileType.PLATFORM)
+            else if (GetType(tileX - 1, tileY) == TileType.PLATFORM
+                 && GetType(tileX + 1, tileY) != TileType.PLATFORM)
             {
                 rect.TextureRect = new IntRect(14, 0, 14, 14);
             }
         }
         public void MovePlatfrom()
         {
-            int playerPosX = (int)(Position.X / SIZE);
-            int playerPosY = (int)(Position.Y / SIZE);
+            int tileX = (int)(Position.X / SIZE);
+            int tileY = (int)(Position.Y / SIZE);
 
-            if (GetType(playerPosX + 1, playerPosY) == TileType.PLATFORM
-                 && GetType(playerPosX - 1, playerPosY) != TileType.PLATFORM
+            if (GetType(tileX + 1, tileY) == TileType.PLATFORM
+                 && GetType(tileX - 1, tileY) != TileType.PLATFORM
                 )
             {
                 List<Tile> listPlatfrom = new List<Tile>();
-                for (int i = playerPosX; GetType(i, playerPosY) == TileType.PLATFORM; i++)
+                for (int i = tileX; GetType(i, tileY) == TileType.PLATFORM; i++)
                 {
-                    listPlatfrom.Add(level.tile[i, playerPosY]);
-                    Tile_Platfrom tilePlatfrom = (Tile_Platfrom)(level.tile[i, playerPosY]);
+                    listPlatfrom.Add(level.tile[i, tileY]);
+                    Tile_Platfrom tilePlatfrom = (Tile_Platfrom)(level.tile[i, tileY]);
                     tilePlatfrom.timer = time;
                 }
                 if (isRight)
                 {
 
                     int moveLastTileX = (int)(listPlatfrom[listPlatfrom.Count-1].Position.X/SIZE);
-                    int moveLastTileY = playerPosY;
+                    int moveLastTileY = tileY;
 
                     int moveFirstTileX = (int)(listPlatfrom[0].Position.X/SIZE);
-                    int moveFirstTileY = playerPosY;
+                    int moveFirstTileY = tileY;
 
                     bool checkPos = GetType(moveLastTileX + 1, moveLastTileY) == TileType.AIR;
                     bool isMove = false;
@@ -77,10 +77,10 @@ namespace Mario.Tiles
                 else
                 {
                     int moveLastTileX = (int)(listPlatfrom[0].Position.X / SIZE);
-                    int moveLastTileY = playerPosY;
+                    int moveLastTileY = tileY;
 
                     int moveFirstTileX = (int)(listPlatfrom[listPlatfrom.Count - 1].Position.X / SIZE);
-                    int moveFirstTileY = playerPosY;
+                    int moveFirstTileY = tileY;
 
                     bool checkPos = GetType(moveLastTileX - 1, moveLastTileY) == TileType.AIR;
                     if (checkPos)
@@ -93,8 +93,8 @@ namespace Mario.Tiles
                 }
                 foreach (var item in listPlatfrom)
                 {
-                    Tile_Platfrom level_Platfrom = (Tile_Platfrom)item;
-                    level_Platfrom.isRight = isRight;
+                    Tile_Platfrom tilePlatfrom = (Tile_Platfrom)item;
+                    tilePlatfrom.isRight = isRight;
                 }
             }
         }

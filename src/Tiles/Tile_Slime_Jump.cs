@@ -12,9 +12,9 @@ namespace Mario.Tiles
             tileType = TileType.SLIME_JUMP;
             rect.FillColor = new Color(75, 188, 0);
         }
-        public void JumpNPC(NPC boxNPC)
+        public void JumpNPC(NPC npc)
         {
-            boxNPC.velocity = new Vector2f(boxNPC.velocity.X, highJump);
+            npc.velocity = new Vector2f(npc.velocity.X, highJump);
         }
         public void FindNPC()
         {
@@ -22,12 +22,12 @@ namespace Mario.Tiles
             {
                 if (level.npc[i] != null)
                 {
-                    NPC NPC = level.npc[i];
+                    NPC npc = level.npc[i];
                     FloatRect rectToTile = new FloatRect(Position - new SFML.System.Vector2f(10, 10), new SFML.System.Vector2f(SIZE, SIZE) + new SFML.System.Vector2f(20, 20));
-                    FloatRect rectToNPC = new FloatRect(NPC.Position - NPC.rect.Origin, NPC.sizeRect);
+                    FloatRect rectToNPC = new FloatRect(npc.Position - npc.rect.Origin, npc.sizeRect);
                     if (rectToTile.Intersects(rectToNPC))
                     {
-                        JumpNPC(NPC);
+                        JumpNPC(npc);
                     }
                 }
             }
