@@ -85,7 +85,7 @@ namespace Mario.NPCS
                 float x = Level.rand.Next((int)Position.X, (int)(Position.X + sizeRect.X));
                 float y = Level.rand.Next((int)Position.Y, (int)(Position.Y + sizeRect.Y));
 
-                Particle particle = new Particle_NPC(new Vector2f(x, y), level);
+                new Particle_NPC(new Vector2f(x, y), level);
             }
         }
 
@@ -129,7 +129,7 @@ namespace Mario.NPCS
                 isDead = true;
                 Random random = new Random();
                 level.player.exp += price;
-                velocity = new Vector2f(random.Next(-2, 3), -10);
+                velocity = new Vector2f(random.Next(-2, 3), push);
             }
         }
 

@@ -66,7 +66,7 @@ namespace Mario.NPCS
         public void MovePlayer()
         {
             
-            if (!(!Keyboard.IsKeyPressed(Keyboard.Key.D) && !Keyboard.IsKeyPressed(Keyboard.Key.Right)) || Joystick.IsButtonPressed(0, 2))
+            if (Keyboard.IsKeyPressed(Keyboard.Key.D) || Keyboard.IsKeyPressed(Keyboard.Key.Right) || Joystick.IsButtonPressed(0, 2))
             {
                 velocity = new Vector2f(speed, velocity.Y);
                 rect.Scale = new Vector2f(1, 1);
@@ -92,7 +92,7 @@ namespace Mario.NPCS
             }
 
             if (velocity.Y == 0)
-                if (!(!Keyboard.IsKeyPressed(Keyboard.Key.Space) && !Keyboard.IsKeyPressed(Keyboard.Key.W)) || Keyboard.IsKeyPressed(Keyboard.Key.Up))
+                if (Keyboard.IsKeyPressed(Keyboard.Key.Space) || Keyboard.IsKeyPressed(Keyboard.Key.W) || Keyboard.IsKeyPressed(Keyboard.Key.Up))
                 {
                     velocity += new Vector2f(0, jump);
                 }

@@ -58,7 +58,7 @@ namespace Mario.Particles
         public void ParticleOnScreen()
         {
             Vector2f levelView = level.camera - (Vector2f)(Program.win.Size / 2);
-            if (Position.Y > levelView.Y + (int)Program.win.Size.Y)
+            if (Position.Y > levelView.Y + Program.win.Size.Y)
             {
                 level.particle[id] = null;
             }

@@ -17,7 +17,7 @@ namespace Mario.Tiles.Spawner
             int TilePosX = (int)(Position.X / SIZE);
             int TilePosY = (int)(Position.Y / SIZE);
             Tile_Air tileAir = new Tile_Air(level);
-            NPC createNPC = NPCList.GetNPC(spawnNPC, new Vector2f(TilePosX * SIZE, TilePosY * SIZE) + startPos, level);
+            NPCList.GetNPC(spawnNPC, new Vector2f(TilePosX * SIZE, TilePosY * SIZE) + startPos, level);
             tileAir.Position = new Vector2f(TilePosX * SIZE, TilePosY * SIZE);
             level.tile[TilePosX, TilePosY] = tileAir;
         }
