@@ -10,7 +10,7 @@ Partial Public Class MarioForm
     End Sub
 
     ''' <summary>
-    ''' Vertical and horizontal step of the coin in pixels per tick; only the sign changes, so the
+    ''' Horizontal and vertical step of the coin in pixels per tick; only the sign changes, so the
     ''' coin always moves diagonally.
     ''' </summary>
     Dim x As Integer = 1
@@ -64,20 +64,19 @@ Partial Public Class MarioForm
 
     Private Sub Timer1_Tick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Timer1.Tick
         If coinPictureBox.Top <= 0 Or coinPictureBox.Top >= ClientSize.Height - coinPictureBox.Height Then
-            ' x is added to Top, so it is the vertical step; it flips when the coin touches the
-            ' top or bottom edge. With ClientSize 608x399 and a 48x64 coin, the bottom limit is
-            ' 399 - 64 = 335.
-            x = -x
+            ' y flips when the coin touches the top or bottom edge. With ClientSize 608x399 and a
+            ' 48x64 coin, the bottom limit is 399 - 64 = 335.
+            y = -y
         End If
         If coinPictureBox.Left <= 0 Or coinPictureBox.Left >= ClientSize.Width - coinPictureBox.Width Then
-            ' y is added to Left, so it is the horizontal step; the right limit is 608 - 48 = 560.
-            y = -y
+            ' x flips at the left or right edge; the right limit is 608 - 48 = 560.
+            x = -x
         End If
 
         ' The edges are tested before moving, so on reaching a limit the coin turns back on the
         ' same tick instead of stepping past it.
-        coinPictureBox.Top += x
-        coinPictureBox.Left += y
+        coinPictureBox.Top += y
+        coinPictureBox.Left += x
 
         'coin collision
         If marioPictureBox.Left <= coinPictureBox.Left + coinPictureBox.Width And _
@@ -104,9 +103,7 @@ Partial Public Class MarioForm
 
     End Sub
 
-    Private Sub Form1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
-        Dim handled As Boolean = False
-
+    Private Sub marioForm_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles MyBase.KeyDown
         Select Case e.KeyCode
             Case Keys.Right
                 ' Marks the arrow key as consumed. Each press moves mario 3 pixels, while the coin
@@ -205,63 +202,62 @@ Partial Public Class MarioForm
 
         Dim myGraphics As Graphics = e.Graphics
 
-        ' The pen named Black draws in blue, and the one named Brown draws in PeachPuff.
-        Dim Black As New Pen(Color.Blue, 4)
+        Dim Blue As New Pen(Color.Blue, 4)
         Dim Red As New Pen(Color.Red, 4)
-        Dim Brown As New Pen(Color.PeachPuff, 4)
+        Dim PeachPuff As New Pen(Color.PeachPuff, 4)
         Dim White As New Pen(Color.White, 4)
 
         '64x64
         myGraphics.DrawLine(Red, 28, 4, 36, 4)
-        myGraphics.DrawLine(Black, 30, 8, 34, 8)
-        myGraphics.DrawLine(Black, 12, 12, 52, 12)
-        myGraphics.DrawLine(Black, 8, 16, 12, 16)
-        myGraphics.DrawLine(Brown, 12, 16, 52, 16)
-        myGraphics.DrawLine(Black, 52, 16, 56, 16)
-        myGraphics.DrawLine(Black, 8, 20, 12, 20)
-        myGraphics.DrawLine(Brown, 12, 20, 20, 20)
+        myGraphics.DrawLine(Blue, 30, 8, 34, 8)
+        myGraphics.DrawLine(Blue, 12, 12, 52, 12)
+        myGraphics.DrawLine(Blue, 8, 16, 12, 16)
+        myGraphics.DrawLine(PeachPuff, 12, 16, 52, 16)
+        myGraphics.DrawLine(Blue, 52, 16, 56, 16)
+        myGraphics.DrawLine(Blue, 8, 20, 12, 20)
+        myGraphics.DrawLine(PeachPuff, 12, 20, 20, 20)
         myGraphics.DrawLine(White, 20, 20, 28, 20)
-        myGraphics.DrawLine(Brown, 28, 20, 36, 20)
+        myGraphics.DrawLine(PeachPuff, 28, 20, 36, 20)
         myGraphics.DrawLine(White, 36, 20, 44, 20)
-        myGraphics.DrawLine(Brown, 44, 20, 52, 20)
-        myGraphics.DrawLine(Black, 52, 20, 56, 20)
-        myGraphics.DrawLine(Black, 8, 24, 12, 24)
-        myGraphics.DrawLine(Brown, 12, 24, 20, 24)
+        myGraphics.DrawLine(PeachPuff, 44, 20, 52, 20)
+        myGraphics.DrawLine(Blue, 52, 20, 56, 20)
+        myGraphics.DrawLine(Blue, 8, 24, 12, 24)
+        myGraphics.DrawLine(PeachPuff, 12, 24, 20, 24)
         myGraphics.DrawLine(White, 20, 24, 24, 24)
-        myGraphics.DrawLine(Black, 24, 24, 28, 24)
-        myGraphics.DrawLine(Brown, 28, 24, 36, 24)
+        myGraphics.DrawLine(Blue, 24, 24, 28, 24)
+        myGraphics.DrawLine(PeachPuff, 28, 24, 36, 24)
         myGraphics.DrawLine(White, 36, 24, 40, 24)
-        myGraphics.DrawLine(Black, 40, 24, 44, 24)
-        myGraphics.DrawLine(Brown, 44, 24, 52, 24)
-        myGraphics.DrawLine(Black, 52, 24, 56, 24)
-        myGraphics.DrawLine(Black, 8, 28, 12, 28)
-        myGraphics.DrawLine(Brown, 12, 28, 52, 28)
-        myGraphics.DrawLine(Black, 52, 28, 56, 28)
-        myGraphics.DrawLine(Black, 8, 32, 12, 32)
-        myGraphics.DrawLine(Brown, 12, 32, 24, 32)
+        myGraphics.DrawLine(Blue, 40, 24, 44, 24)
+        myGraphics.DrawLine(PeachPuff, 44, 24, 52, 24)
+        myGraphics.DrawLine(Blue, 52, 24, 56, 24)
+        myGraphics.DrawLine(Blue, 8, 28, 12, 28)
+        myGraphics.DrawLine(PeachPuff, 12, 28, 52, 28)
+        myGraphics.DrawLine(Blue, 52, 28, 56, 28)
+        myGraphics.DrawLine(Blue, 8, 32, 12, 32)
+        myGraphics.DrawLine(PeachPuff, 12, 32, 24, 32)
         myGraphics.DrawLine(Red, 24, 32, 40, 32)
-        myGraphics.DrawLine(Brown, 40, 32, 52, 32)
-        myGraphics.DrawLine(Black, 52, 32, 56, 32)
-        myGraphics.DrawLine(Black, 12, 36, 52, 36)
-        myGraphics.DrawLine(Black, 4, 40, 12, 40)
+        myGraphics.DrawLine(PeachPuff, 40, 32, 52, 32)
+        myGraphics.DrawLine(Blue, 52, 32, 56, 32)
+        myGraphics.DrawLine(Blue, 12, 36, 52, 36)
+        myGraphics.DrawLine(Blue, 4, 40, 12, 40)
         myGraphics.DrawLine(Red, 12, 40, 52, 40)
-        myGraphics.DrawLine(Black, 52, 40, 60, 40)
-        myGraphics.DrawLine(Brown, 0, 44, 8, 44)
-        myGraphics.DrawLine(Black, 8, 44, 12, 44)
+        myGraphics.DrawLine(Blue, 52, 40, 60, 40)
+        myGraphics.DrawLine(PeachPuff, 0, 44, 8, 44)
+        myGraphics.DrawLine(Blue, 8, 44, 12, 44)
         myGraphics.DrawLine(Red, 12, 44, 28, 44)
         myGraphics.DrawLine(White, 28, 44, 36, 44)
         myGraphics.DrawLine(Red, 36, 44, 52, 44)
-        myGraphics.DrawLine(Black, 52, 44, 56, 44)
-        myGraphics.DrawLine(Brown, 56, 44, 64, 44)
-        myGraphics.DrawLine(Black, 8, 48, 12, 48)
+        myGraphics.DrawLine(Blue, 52, 44, 56, 44)
+        myGraphics.DrawLine(PeachPuff, 56, 44, 64, 44)
+        myGraphics.DrawLine(Blue, 8, 48, 12, 48)
         myGraphics.DrawLine(Red, 12, 48, 52, 48)
-        myGraphics.DrawLine(Black, 52, 48, 56, 48)
-        myGraphics.DrawLine(Black, 12, 52, 52, 52)
-        myGraphics.DrawLine(Black, 16, 56, 24, 56)
-        myGraphics.DrawLine(Black, 40, 56, 48, 56)
-        myGraphics.DrawLine(Black, 12, 60, 28, 60)
-        myGraphics.DrawLine(Black, 36, 60, 52, 60)
-        Black.Dispose() : Red.Dispose() : Brown.Dispose() : White.Dispose()
+        myGraphics.DrawLine(Blue, 52, 48, 56, 48)
+        myGraphics.DrawLine(Blue, 12, 52, 52, 52)
+        myGraphics.DrawLine(Blue, 16, 56, 24, 56)
+        myGraphics.DrawLine(Blue, 40, 56, 48, 56)
+        myGraphics.DrawLine(Blue, 12, 60, 28, 60)
+        myGraphics.DrawLine(Blue, 36, 60, 52, 60)
+        Blue.Dispose() : Red.Dispose() : PeachPuff.Dispose() : White.Dispose()
 
     End Sub
 
