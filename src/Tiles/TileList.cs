@@ -23,10 +23,10 @@ namespace Mario.Tiles
             if (type == TileType.SPAWNER_HAMSTER) tile = new Spawner.Tile_Hamster(level);
             if (type == TileType.SPAWNER_FINISH) tile = new Spawner.Tile_Finish(level);
             if (type == TileType.SPAWNER_FIRE) tile = new Spawner.Tile_Fire(level);
-            if (type == TileType.PLATFORM) tile = new Tile_Platfrom(level);
+            if (type == TileType.PLATFORM) tile = new Tile_Platform(level);
             if (type == TileType.MUSHROOM) tile = new Tile_Mushroom(level);
             if (type == TileType.FOLIAGE) tile = new Tile_Foliage(level);
-            if (type == TileType.DOOR_200) tile = new Door.TIle_Door_200(level);
+            if (type == TileType.DOOR_200) tile = new Door.Tile_Door_200(level);
             if (type == TileType.DOOR_300) tile = new Door.Tile_Door_300(level);
             if (type == TileType.DOOR_400) tile = new Door.Tile_Door_400(level);
             if (type == TileType.DOOR_500) tile = new Door.Tile_Door_500(level);

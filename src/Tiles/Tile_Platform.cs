@@ -3,12 +3,12 @@ using System.Collections.Generic;
 
 namespace Mario.Tiles
 {
-    class Tile_Platfrom : Tile
+    class Tile_Platform : Tile
     {
         public bool isRight = false;
         public int timer;
         public int time = 30;
-        public Tile_Platfrom(Level level) : base(Content.TileList_Platform, Color.White, TileType.PLATFORM, level)
+        public Tile_Platform(Level level) : base(Content.TileList_Platform, Color.White, TileType.PLATFORM, level)
         {
             rect.TextureRect = new IntRect(0, 14, 14, 14);
             timer = time;
@@ -34,7 +34,7 @@ namespace Mario.Tiles
                 rect.TextureRect = new IntRect(14, 0, 14, 14);
             }
         }
-        public void MovePlatfrom()
+        public void MovePlatform()
         {
             int tileX = (int)(Position.X / SIZE);
             int tileY = (int)(Position.Y / SIZE);
@@ -43,20 +43,20 @@ namespace Mario.Tiles
                  && GetType(tileX - 1, tileY) != TileType.PLATFORM
                 )
             {
-                List<Tile> listPlatfrom = new List<Tile>();
+                List<Tile> listPlatform = new List<Tile>();
                 for (int i = tileX; GetType(i, tileY) == TileType.PLATFORM; i++)
                 {
-                    listPlatfrom.Add(level.tile[i, tileY]);
-                    Tile_Platfrom tilePlatfrom = (Tile_Platfrom)(level.tile[i, tileY]);
-                    tilePlatfrom.timer = time;
+                    listPlatform.Add(level.tile[i, tileY]);
+                    Tile_Platform tilePlatform = (Tile_Platform)(level.tile[i, tileY]);
+                    tilePlatform.timer = time;
                 }
                 if (isRight)
                 {
 
-                    int moveLastTileX = (int)(listPlatfrom[listPlatfrom.Count-1].Position.X/SIZE);
+                    int moveLastTileX = (int)(listPlatform[listPlatform.Count-1].Position.X/SIZE);
                     int moveLastTileY = tileY;
 
-                    int moveFirstTileX = (int)(listPlatfrom[0].Position.X/SIZE);
+                    int moveFirstTileX = (int)(listPlatform[0].Position.X/SIZE);
                     int moveFirstTileY = tileY;
 
                     bool checkPos = GetType(moveLastTileX + 1, moveLastTileY) == TileType.AIR;
@@ -76,10 +76,10 @@ namespace Mario.Tiles
                 }
                 else
                 {
-                    int moveLastTileX = (int)(listPlatfrom[0].Position.X / SIZE);
+                    int moveLastTileX = (int)(listPlatform[0].Position.X / SIZE);
                     int moveLastTileY = tileY;
 
-                    int moveFirstTileX = (int)(listPlatfrom[listPlatfrom.Count - 1].Position.X / SIZE);
+                    int moveFirstTileX = (int)(listPlatform[listPlatform.Count - 1].Position.X / SIZE);
                     int moveFirstTileY = tileY;
 
                     bool checkPos = GetType(moveLastTileX - 1, moveLastTileY) == TileType.AIR;
@@ -91,10 +91,10 @@ namespace Mario.Tiles
                     if (!checkPos)
                         isRight = !isRight;
                 }
-                foreach (var item in listPlatfrom)
+                foreach (var item in listPlatform)
                 {
-                    Tile_Platfrom tilePlatfrom = (Tile_Platfrom)item;
-                    tilePlatfrom.isRight = isRight;
+                    Tile_Platform tilePlatform = (Tile_Platform)item;
+                    tilePlatform.isRight = isRight;
                 }
             }
         }
@@ -109,7 +109,7 @@ namespace Mario.Tiles
                 timer = 0;
             if (timer == 0)
             {
-                MovePlatfrom();
+                MovePlatform();
             }
             SetTileRectPlatform();
         }
